@@ -47,6 +47,7 @@ Public Class Form1
     Dim sw As New System.Diagnostics.Stopwatch
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        AddHandler Microsoft.Win32.SystemEvents.PowerModeChanged, AddressOf SystemEvents_PowerModeChanged
         Dim SettingFile As String = Application.UserAppDataPath & "Set_Ocillo.ini"
 
         ' Reads sixteen lines in the exact order FormClosing writes them. Booleans come back from
