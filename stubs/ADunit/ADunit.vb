@@ -68,7 +68,7 @@ Module ADunit
             Case "ST"
                 If Streamer Is Nothing Then
                     StopStream = False
-                    Streamer = New Thread(AddressOf Stream)
+                    Streamer = New Thread(AddressOf Stream) With {.IsBackground = True}
                     Streamer.Start()
                 End If
         End Select
