@@ -127,6 +127,8 @@ Public Class Form1
         TestF = 0
     End Sub
     Private Sub Start()
+        ' A Start that threw part way leaves the port open; close it so this one can open it.
+        If SerialPort.IsOpen Then SerialPort.Close()
         SerialPort.PortName = ComboBoxPort.Text
         SerialPort.DtrEnable = True
         SerialPort.RtsEnable = True
@@ -559,6 +561,7 @@ TimeToEnd:
         PictureBoxD.Image = img1
 
         PictureBoxD.Image = New Bitmap(PictureBoxD.ClientRectangle.Width, PictureBoxD.ClientRectangle.Height)
+        img1.Dispose()
         Dim g As Graphics = Graphics.FromImage(PictureBoxD.Image)
 
 
@@ -614,8 +617,8 @@ TimeToEnd:
 
             'ダイアログを表示する
             If ofd.ShowDialog() = DialogResult.OK Then
-                DataDir = ofd.FileName
-                ReRun(DataDir)
+                DataDir = System.IO.Path.GetDirectoryName(ofd.FileName)
+                ReRun(ofd.FileName)
             End If
             ComboBoxMode.Text = "One Shot"
         End If
@@ -666,7 +669,7 @@ TimeToEnd:
                 Tunit = 10.0
             Case "<<Sec"
                 Tscale = "7"
-                If TextBoxTime.Text = "" Then TextBoxTime.Text = "1"
+                If Val(TextBoxTime.Text) < 1 Then TextBoxTime.Text = "1"
                 ' Writing the normalised text raises TextChanged again; this stops once the text
                 ' no longer changes.
                 TextBoxTime.Text = CInt(TextBoxTime.Text)
@@ -722,9 +725,9 @@ TimeToEnd:
         End If
     End Sub
     ''' <summary>
-    ''' Sends the first two characters and a line feed one at a time, waiting for one reply
-    ''' character after each. Any further characters are not sent. The first two replies are kept in
-    ''' RdChr for callers to inspect.
+    ''' Sends the first two characters (or the only one) and a line feed one at a time, waiting for
+    ''' one reply character after each. Any further characters are not sent. The first two replies
+    ''' are kept in RdChr for callers to inspect.
     ''' </summary>
     Private Sub Command(ByVal a As String)
         Dim RC(1) As Char
@@ -737,10 +740,12 @@ TimeToEnd:
         End While
         SerialPort.Read(RC, 0, 1)
 
-        SerialPort.Write(Mid(a, 2, 1))
-        While SerialPort.BytesToRead < 1
-        End While
-        SerialPort.Read(RC1, 0, 1)
+        If Len(a) > 1 Then
+            SerialPort.Write(Mid(a, 2, 1))
+            While SerialPort.BytesToRead < 1
+            End While
+            SerialPort.Read(RC1, 0, 1)
+        End If
         SerialPort.Write(vbLf)
         While SerialPort.BytesToRead < 1
         End While
@@ -785,6 +790,7 @@ TimeToEnd:
         End If
 
 
+        bPen.Dispose()
         g.Dispose()
     End Sub
     ''' <summary>
@@ -816,6 +822,8 @@ TimeToEnd:
 
         End If
 
+        bPen.Dispose()
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -842,6 +850,7 @@ TimeToEnd:
         PictureBoxD.Image = img1
 
         PictureBoxD.Image = New Bitmap(PictureBoxD.ClientRectangle.Width, PictureBoxD.ClientRectangle.Height)
+        img1.Dispose()
         Dim g As Graphics = Graphics.FromImage(PictureBoxD.Image)
 
 
@@ -974,9 +983,11 @@ TimeToEnd:
     End Sub
 
     Private Sub DataFolderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataFolderToolStripMenuItem.Click
-        ' Number of rotating files: 0 becomes 1, and anything above 100 becomes 100.
+        ' Number of rotating files: 0 becomes 1, and anything above 100 becomes 100. Text that is
+        ' not a number clears the count, as Cancel does.
         DataNo = InputBox("How many files for data ?")
-        If DataNo = "" Then
+        If Not IsNumeric(DataNo) Then
+            DataNo = ""
             Exit Sub
         End If
         If DataNo = "0" Then DataNo = "1"
@@ -999,7 +1010,7 @@ TimeToEnd:
         If ofd.ShowDialog() = DialogResult.OK Then
             ' Drops the last four characters so SaveData can append the number.
             DataFile = Microsoft.VisualBasic.Left(ofd.FileName, Len(ofd.FileName) - 4)
-            DataDir = ofd.FileName
+            DataDir = System.IO.Path.GetDirectoryName(ofd.FileName)
 
         Else
             ' Cancel clears the count; SaveData treats an empty count as 1.
@@ -1025,7 +1036,7 @@ TimeToEnd:
 
             End If
             SerialPort.Close()
-            TextBox1.Text = "Zero=" + CStr(CInt(ZeroR0) - 512)
+            If ZeroR0 <> "" Then TextBox1.Text = "Zero=" + CStr(CInt(ZeroR0) - 512)
 
         End If
 
@@ -1083,16 +1094,22 @@ TimeToEnd:
     End Sub
 
     Private Sub VersionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VersionToolStripMenuItem.Click
+        ' Like calibration, this opens the port itself, so it runs only while no measurement holds it.
+        If Measure = 1 Then Exit Sub
 
         SerialPort.PortName = ComboBoxPort.Text
         SerialPort.DtrEnable = True
         SerialPort.RtsEnable = True
         SerialPort.Open()
         ' "MM" is followed by a text line. With the 100 ms ReadTimeout, a missing line raises
-        ' TimeoutException.
-        Command("MM")
-        MsgBox("（株）Example Instruments" & vbLf & "evleRen System version = " _
-               + Version + vbLf + "ADunit Version = " + SerialPort.ReadLine())
+        ' TimeoutException, which is shown before the port is closed.
+        Try
+            Command("MM")
+            MsgBox("（株）Example Instruments" & vbLf & "evleRen System version = " _
+                   + Version + vbLf + "ADunit Version = " + SerialPort.ReadLine())
+        Catch ex As Exception
+            ToolTip1.Show(ex.Message, Me, 100, 44, 300000)
+        End Try
         SerialPort.Close()
 
     End Sub
@@ -1103,6 +1120,7 @@ TimeToEnd:
     End Sub
 
     Private Sub ADunitCheckToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ADunitCheckToolStripMenuItem.Click
+        If Measure = 1 Then Exit Sub
 
         SerialPort.PortName = ComboBoxPort.Text
         SerialPort.DtrEnable = True

@@ -67,7 +67,11 @@ Public Class JobTests
 
     <Fact>
     Sub ZeroIsReadOnEveryRange()
-        Form = Open(Settings(), "OK", "OK")
+        Dim lines() As String = Settings()
+        lines(12) = ""
+        Form = Open(lines, "Cancel", "OK", "OK")
+        Form.ZeroToolStripMenuItem.PerformClick()
+        Assert.Equal("", Form.TextBox1.Text)
         Unit.Signal(0.01, 0, 0)
         Form.ZeroToolStripMenuItem.PerformClick()
         Assert.Equal("Zero=10", Form.TextBox1.Text)
@@ -120,6 +124,11 @@ Public Class JobTests
         Form.TextBoxTime.Text = "abc"
         Assert.Equal("", Form.TextBoxTime.Text)
         Measure()
+        Assert.Equal("1", Form.TextBoxTime.Text)
+        ' Zero would average no samples, so nothing would be drawn.
+        Form.TextBoxLevel.Text = ""
+        Form.TextBoxTime.Text = "0"
+        WaitFor(Function() Form.TextBoxLevel.Text <> "")
         Assert.Equal("1", Form.TextBoxTime.Text)
     End Sub
 
@@ -236,6 +245,7 @@ Public Class JobTests
     <Theory>
     <InlineData("0", "1")>
     <InlineData("150", "100")>
+    <InlineData("abc", "")>
     Sub DataFileCountIsKeptWithinOneToHundred(ByVal count As String, ByVal kept As String)
         Form = Open(Settings(), count, Path.Combine(Application.UserAppDataPath, "cap.csv"), "OK")
         Form.DataFolderToolStripMenuItem.PerformClick()
@@ -259,6 +269,11 @@ Public Class JobTests
         Form.VersionToolStripMenuItem.PerformClick()
         Assert.Contains("evleRen System version = v2.10" & vbLf & "ADunit Version = ADunit stand-in 1.0", Dialogs.Single())
         Assert.False(Form.SerialPort.IsOpen)
+        ' A running measurement keeps the port: neither item opens it.
+        Measure()
+        Form.VersionToolStripMenuItem.PerformClick()
+        Form.ADunitCheckToolStripMenuItem.PerformClick()
+        Assert.Equal("Measure", Form.ButtonStart.Text)
     End Sub
 
     <Fact>
@@ -275,11 +290,14 @@ Public Class JobTests
 
     <Fact>
     Sub ADunitCheckShowsEachReply()
-        Form = Open(Settings(), "R1", "QQ", "")
+        Form = Open(Settings(), "T", "R1", "QQ", "")
         Unit.Signal(1.85, 0, 0)
-        Form.ADunitCheckToolStripMenuItem.PerformClick()
+        ' A command that hangs waiting for the unit fails once the port is closed under it.
+        Using watchdog As New Threading.Timer(Sub(state) Form.SerialPort.Close(), Nothing, 10000, Threading.Timeout.Infinite)
+            Form.ADunitCheckToolStripMenuItem.PerformClick()
+        End Using
         Assert.Equal("QQ / QQ / AF00", Form.TextBox1.Text)
-        Assert.Equal(3, Dialogs.Count)
+        Assert.Equal(4, Dialogs.Count)
         Assert.False(Form.SerialPort.IsOpen)
     End Sub
 
