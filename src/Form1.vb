@@ -244,9 +244,7 @@ Public Class Form1
         ' Accepts only 0-9 and upper-case A-F in both positions and parses the pair as one hex
         ' byte, 0 to 255; "9C" gives 156.
         If (RdChr(0) > "/" And RdChr(0) < ":" Or RdChr(0) > "@" And RdChr(0) < "G") And (RdChr(1) > "/" And RdChr(1) < ":" Or RdChr(1) > "@" And RdChr(1) < "G") Then
-            Dim UD As String = RdChr(0) + RdChr(1)
-            Dim Vin As String = "&H" + Mid(UD, 1, 2)
-            RecNum = CInt(Vin)
+            RecNum = CInt("&H" + RdChr(0) + RdChr(1))
         Else
             ' 256 is one above any two-digit hex value, so callers test for it to detect a
             ' malformed pair.
@@ -873,7 +871,7 @@ TimeToEnd:
         Dim St As String = " " + CStr(Vval) + "V"
 
         Dim fnt As Font = New Font("MS UI Gothic", 10)
-        g.DrawString(St, fnt, Brushes.Green, CSng(X), CSng(Y))
+        g.DrawString(St, fnt, Brushes.Green, X, Y)
         g.DrawLine(Pens.Green, X - 2, Y, X + 2, Y)
 
         fnt.Dispose()
